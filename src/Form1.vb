@@ -57,8 +57,8 @@ Public Class Form1
 			' This must match the cell size in PutMasu, or clicks map to the wrong tile. Each cell
 			' is intMX pixels plus a 1-pixel gap; with width 240, intMX = 59 and x = 130 gives
 			' column 2.
-			intMX = CInt(Int(Me.Width / 4) - 1)
-			intMY = CInt(Int((Me.Height - Panel1.Height) / 4) - 1)
+			intMX = CInt(Int(Me.ClientSize.Width / 4) - 1)
+			intMY = CInt(Int((Me.ClientSize.Height - Panel1.Height) / 4) - 1)
 
 			intX = CInt(Fix(e.X / (intMX + 1)))
 			intY = CInt(Fix(e.Y / (intMY + 1)))
@@ -346,18 +346,18 @@ Public Class Form1
 			intDeg = (intTimerCount * 5) Mod 360
 
 			' intSize is half the smaller of the form width and the height above Panel1.
-			intSize = CInt(Me.Width / 2)
-			If Me.Height - Panel1.Height < Me.Width Then
-				intSize = CInt((Me.Height - Panel1.Height) / 2)
+			intSize = CInt(Me.ClientSize.Width / 2)
+			If Me.ClientSize.Height - Panel1.Height < Me.ClientSize.Width Then
+				intSize = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 			End If
-			x = CInt(Me.Width / 2)
-			y = CInt((Me.Height - Panel1.Height) / 2)
+			x = CInt(Me.ClientSize.Width / 2)
+			y = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 			intR = CInt(intSize * Math.Cos((intDeg / 180) * Math.PI) * 0.8)
 			cy = CInt(intSize * Math.Sin((intDeg / 180) * Math.PI) * 0.8)
 
 			' Static, so the bitmap is made once with the form size at first use and reused on
 			' every later tick.
-			Static bmpStage01 As Bitmap = New Bitmap(Me.Width, Me.Height - Panel1.Height)
+			Static bmpStage01 As Bitmap = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - Panel1.Height)
 			objG = Graphics.FromImage(bmpStage01)
 
 			objP = New Pen(Color.Black, 3)
@@ -407,12 +407,12 @@ Public Class Form1
 			' 12 degrees per tick, so one turn takes 30 ticks, 6 s.
 			intDeg = (intTimerCount * 12) Mod 360
 
-			intSize = CInt(Me.Width / 2)
-			If Me.Height - Panel1.Height < Me.Width Then
-				intSize = CInt((Me.Height - Panel1.Height) / 2)
+			intSize = CInt(Me.ClientSize.Width / 2)
+			If Me.ClientSize.Height - Panel1.Height < Me.ClientSize.Width Then
+				intSize = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 			End If
-			x = CInt(Me.Width / 2)
-			y = CInt((Me.Height - Panel1.Height) / 2)
+			x = CInt(Me.ClientSize.Width / 2)
+			y = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 			lx = CInt(x - intSize / 2)
 			ly = y
 			rx = CInt(x + intSize / 2)
@@ -436,7 +436,7 @@ Public Class Form1
 
 			points = New Point() {p1, p2, p3, p4}
 
-			Static bmpStage02 As Bitmap = New Bitmap(Me.Width, Me.Height - Panel1.Height)
+			Static bmpStage02 As Bitmap = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - Panel1.Height)
 			objG = Graphics.FromImage(bmpStage02)
 
 			objB = New SolidBrush(Color.Gray)
@@ -495,13 +495,13 @@ Public Class Form1
 		Try
 			intDeg = (intTimerCount * 5) Mod 360
 
-			cx = CInt(Me.Width / 2)
+			cx = CInt(Me.ClientSize.Width / 2)
 
-			If Me.Height - Panel1.Height < Me.Width Then
-				cx = CInt((Me.Height - Panel1.Height) / 2)
+			If Me.ClientSize.Height - Panel1.Height < Me.ClientSize.Width Then
+				cx = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 			End If
-			cxl = CInt(Me.Width / 2)
-			cy = CInt((Me.Height - Panel1.Height) / 2)
+			cxl = CInt(Me.ClientSize.Width / 2)
+			cy = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 
 			l = CInt(cxl - cx * 0.65)
 			cyl = cy
@@ -521,7 +521,7 @@ Public Class Form1
 			r1 = CInt(Math.Cos(Math.PI / 6) * l1)
 			r2 = CInt(Math.Sin(Math.PI / 6) * l1)
 
-			Static bmpStage03 As Bitmap = New Bitmap(Me.Width, Me.Height - Panel1.Height)
+			Static bmpStage03 As Bitmap = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height - Panel1.Height)
 			objG = Graphics.FromImage(bmpStage03)
 			objP = New Pen(Color.Black)
 			objB = New SolidBrush(Color.Black)
@@ -614,8 +614,8 @@ Public Class Form1
 		Dim y As Integer
 		Dim objB As Brush
 		Try
-			cx = CInt(Int(Me.Width / 4) - 1)
-			cy = CInt(Int((Me.Height - Panel1.Height) / 4) - 1)
+			cx = CInt(Int(Me.ClientSize.Width / 4) - 1)
+			cy = CInt(Int((Me.ClientSize.Height - Panel1.Height) / 4) - 1)
 
 			objG = Me.CreateGraphics()
 
