@@ -370,6 +370,9 @@ Public Class Form1
 			objG.DrawLine(objP, x, y, x + intR, y + cy)
 
 			objG.Dispose()
+			objP.Dispose()
+			objaP.Dispose()
+			objB.Dispose()
 
 			PutMasu(bmpStage01)
 
@@ -451,6 +454,8 @@ Public Class Form1
 			End If
 
 			objG.Dispose()
+			objB.Dispose()
+			objGB.Dispose()
 
 			PutMasu(bmpStage02)
 
@@ -591,6 +596,8 @@ Public Class Form1
 			objG.FillPolygon(objB, cpp)
 
 			objG.Dispose()
+			objP.Dispose()
+			objB.Dispose()
 
 			PutMasu(bmpStage03)
 
@@ -642,6 +649,7 @@ Public Class Form1
 			Next y
 
 			objG.Dispose()
+			objB.Dispose()
 		Catch ex As Exception
 			MsgBox("エラーが発生しました。終了します。", MsgBoxStyle.Critical)
 			Me.Close()
