@@ -57,11 +57,11 @@ Public Class Form1
 			' This must match the cell size in PutMasu, or clicks map to the wrong tile. Each cell
 			' is intMX pixels plus a 1-pixel gap; with width 240, intMX = 59 and x = 130 gives
 			' column 2.
-			intMX = CInt(Int(Me.ClientSize.Width / 4) - 1)
-			intMY = CInt(Int((Me.ClientSize.Height - Panel1.Height) / 4) - 1)
+			intMX = CInt(Int(Me.ClientSize.Width / intMasu) - intFrameWidth)
+			intMY = CInt(Int((Me.ClientSize.Height - Panel1.Height) / intMasu) - intFrameWidth)
 
-			intX = CInt(Fix(e.X / (intMX + 1)))
-			intY = CInt(Fix(e.Y / (intMY + 1)))
+			intX = CInt(Fix(e.X / (intMX + intFrameWidth)))
+			intY = CInt(Fix(e.Y / (intMY + intFrameWidth)))
 			' Returns the direction of the gap next to the clicked tile, or MOVE_STAY, in which
 			' case PanelMove leaves the board unchanged.
 			intRes = GetVector(intX, intY)
@@ -74,8 +74,8 @@ Public Class Form1
 				blnCorrect = True
 				For intRow = 0 To 3
 					For intCol = 0 To 3
-						' Tile numbering is col + row * 4, the same as InitializeMasu.
-						If intTarget(intCol, intRow) <> intCol + intRow * 4 And intTarget(intCol, intRow) <> -1 Then
+						' Tile numbering is col + row * intMasu, the same as InitializeMasu.
+						If intTarget(intCol, intRow) <> intCol + intRow * intMasu And intTarget(intCol, intRow) <> -1 Then
 							blnCorrect = False
 							Exit For
 						End If
@@ -621,8 +621,8 @@ Public Class Form1
 		Dim y As Integer
 		Dim objB As Brush
 		Try
-			cx = CInt(Int(Me.ClientSize.Width / 4) - 1)
-			cy = CInt(Int((Me.ClientSize.Height - Panel1.Height) / 4) - 1)
+			cx = CInt(Int(Me.ClientSize.Width / intMasu) - intFrameWidth)
+			cy = CInt(Int((Me.ClientSize.Height - Panel1.Height) / intMasu) - intFrameWidth)
 
 			objG = Me.CreateGraphics()
 
@@ -633,7 +633,7 @@ Public Class Form1
 					'座標変換 x + y * intMasu
 					'座標変換 c mod intMasu = cx , c / intMasu = cy
 					If intTarget(x, y) < 0 Then
-						objG.FillRectangle(objB, x * (cx + 1), y * (cy + 1), cx, cy)
+						objG.FillRectangle(objB, x * (cx + intFrameWidth), y * (cy + intFrameWidth), cx, cy)
 					Else
 						' Converts the tile number back to its home cell in the picture, e.g. 6
 						' gives sx = 2, sy = 1.
