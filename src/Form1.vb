@@ -482,7 +482,7 @@ Public Class Form1
 		Dim p As Integer
 		Dim objG As Graphics
 		Dim intDeg As Integer
-		Dim cx As Integer
+		Dim intSize As Integer
 		Dim cy As Integer
 		Dim objP As Pen
 		Dim cp1 As Point
@@ -494,28 +494,28 @@ Public Class Form1
 		Dim cpx2 As Integer
 		Dim cpy2 As Integer
 
-		Dim cxl As Integer
+		Dim cx As Integer
 		Dim cyl As Integer
 		Dim cyr As Integer
 		Try
 			intDeg = (intTimerCount * 5) Mod 360
 
-			cx = CInt(Me.ClientSize.Width / 2)
+			intSize = CInt(Me.ClientSize.Width / 2)
 
 			If Me.ClientSize.Height - Panel1.Height < Me.ClientSize.Width Then
-				cx = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
+				intSize = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 			End If
-			cxl = CInt(Me.ClientSize.Width / 2)
+			cx = CInt(Me.ClientSize.Width / 2)
 			cy = CInt((Me.ClientSize.Height - Panel1.Height) / 2)
 
-			l = CInt(cxl - cx * 0.65)
+			l = CInt(cx - intSize * 0.65)
 			cyl = cy
-			r = CInt(cxl + cx * 0.65)
+			r = CInt(cx + intSize * 0.65)
 			cyr = cy
 
-			p = CInt(cx * Math.Cos(intDeg / 180 * Math.PI) * 0.8)
-			l4 = CInt(cx * 0.4)
-			m = CInt(cx * 0.6)
+			p = CInt(intSize * Math.Cos(intDeg / 180 * Math.PI) * 0.8)
+			l4 = CInt(intSize * 0.4)
+			m = CInt(intSize * 0.6)
 
 			l1 = l4
 			l2 = CInt(Math.Cos(Math.PI / 6) * l1)
@@ -589,8 +589,8 @@ Public Class Form1
 
 			'FillPolygonを利用してポインタを描写する
 			cp1 = New Point(CInt((cpx1 + cpx2) / 2), CInt((cpy1 + cpy2) / 2))
-			cp2 = New Point(CInt((cpx1 + cpx2) / 2 + cx * 0.1), cyr + m + l3)
-			cp3 = New Point(CInt((cpx1 + cpx2) / 2 - cx * 0.1), cyl + m + l3)
+			cp2 = New Point(CInt((cpx1 + cpx2) / 2 + intSize * 0.1), cyr + m + l3)
+			cp3 = New Point(CInt((cpx1 + cpx2) / 2 - intSize * 0.1), cyl + m + l3)
 			cpp = New Point() {cp1, cp2, cp3}
 
 			objG.FillPolygon(objB, cpp)
