@@ -331,7 +331,6 @@ Public Class Form1
 	Private Sub DrawClock()
 		'時計
 		Dim objP As Pen
-		Dim objaP As Pen
 		Dim objB As Brush
 		Dim objG As Graphics
 		Dim intR As Integer
@@ -361,7 +360,6 @@ Public Class Form1
 			objG = Graphics.FromImage(bmpStage01)
 
 			objP = New Pen(Color.Black, 3)
-			objaP = New Pen(Color.Yellow, 3)
 			objB = New SolidBrush(Color.Yellow)
 
 			objG.Clear(Color.Silver)	'初期化
@@ -371,7 +369,6 @@ Public Class Form1
 
 			objG.Dispose()
 			objP.Dispose()
-			objaP.Dispose()
 			objB.Dispose()
 
 			PutMasu(bmpStage01)
