@@ -314,7 +314,7 @@ Public Class Form1
 
 	Private Sub DrawPanels(ByVal intLv As Integer)
 		'パネルを選択して描画
-		Select Case intStage
+		Select Case intLv
 			Case 1
 				DrawClock()
 
