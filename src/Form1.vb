@@ -657,7 +657,7 @@ Public Class Form1
 	''' Exactly one cell holds -1, so at most one direction can match. The check order only sets
 	''' which test runs first.
 	''' </summary>
-	Private Function GetVector(ByVal x As Integer, ByVal y As Integer)
+	Private Function GetVector(ByVal x As Integer, ByVal y As Integer) As Integer
 		'指定マスの移動可能方向を返す
 		Try
 			'左
